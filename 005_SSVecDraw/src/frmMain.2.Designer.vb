@@ -1,0 +1,56 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ToolStrip1 As ToolStrip
+    Friend WithEvents StatusStrip1 As StatusStrip
+    Friend WithEvents lblSpring As ToolStripStatusLabel
+    Friend WithEvents pbMain As PictureBox
+    Friend WithEvents lblStatus As ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabel2 As ToolStripStatusLabel
+    Friend WithEvents lblMousePos As ToolStripStatusLabel
+    Friend WithEvents Label1 As Label
+    Friend WithEvents numHeight As NumericUpDown
+    Friend WithEvents Label8 As Label
+    Friend WithEvents numWidth As NumericUpDown
+    Friend WithEvents Label11 As Label
+    Friend WithEvents Label4 As Label
+    Friend WithEvents numY As NumericUpDown
+    Friend WithEvents Label5 As Label
+    Friend WithEvents Label3 As Label
+    Friend WithEvents numX As NumericUpDown
+    Friend WithEvents Label2 As Label
+    Friend WithEvents RadCentre As RadioButton
+    Friend WithEvents RadBottomRight As RadioButton
+    Friend WithEvents RadBottomLeft As RadioButton
+    Friend WithEvents RadTopRight As RadioButton
+    Friend WithEvents RadTopLeft As RadioButton
+    Friend WithEvents lblCornerMM As Label
+    Friend WithEvents numCornerRadX As NumericUpDown
+    Friend WithEvents lblCornerRad As Label
+    Friend WithEvents pnlCornerRad As Panel
+    Friend WithEvents menLoad As ToolStripButton
+    Friend WithEvents menStock As ToolStripDropDownButton
+    Friend WithEvents WidthToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents menJobWidth As ToolStripTextBox
+    Friend WithEvents MmToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents HeightToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents menJobHeight As ToolStripTextBox
+    Friend WithEvents MmToolStripMenuItem1 As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator9 As ToolStripSeparator
+    Friend WithEvents lblZoom As ToolStripLabel
+    Friend WithEvents menZoomIn As ToolStripButton
+    Friend WithEvents menZoomOut As ToolStripButton
+    Friend WithEvents pnlLocationSelect As Panel
+    Friend WithEvents Label17 As Label
+    Friend WithEvents Label10 As Label
+    Friend WithEvents numCornerRadY As NumericUpDown
+    Friend WithEvents Label6 As Label
+    Friend WithEvents Label18 As Label
+    Friend WithEvents ToolStripSeparator6 As ToolStripSeparator
+    Friend WithEvents menGrid As ToolStripDropDownButton
+    Friend WithEvents menEnableGrid As ToolStripMenuItem
+    Friend WithEvents menGridSize As ToolStripMenuItem
+    Friend WithEvents txtGridSize As ToolStripTextBox
+    Friend WithEvents MmToolStripMenuItem3 As ToolStripMenuItem
+End Class
