@@ -25,6 +25,8 @@ Public Class AIClient
     Public Property SystemPrompt As String = ""
     Public Property MaxTokens As Integer = 4096
     Public Property Temperature As Double = 0.7
+    Public Property ClaudeApiUrl As String = CLAUDE_API_URL
+    Public Property OpenAIApiUrl As String = OPENAI_API_URL
 
     ''' <summary>
     ''' A new array is built on each call; a provider with no case here gets an empty array.
@@ -131,7 +133,7 @@ Public Class AIClient
         Dim json = _serializer.Serialize(requestBody)
         Dim content As New StringContent(json, Encoding.UTF8, "application/json")
 
-        Dim request As New HttpRequestMessage(HttpMethod.Post, CLAUDE_API_URL)
+        Dim request As New HttpRequestMessage(HttpMethod.Post, ClaudeApiUrl)
         request.Content = content
         request.Headers.Add("x-api-key", ApiKey)
         request.Headers.Add("anthropic-version", CLAUDE_API_VERSION)
@@ -201,7 +203,7 @@ Public Class AIClient
         Dim json = _serializer.Serialize(requestBody)
         Dim content As New StringContent(json, Encoding.UTF8, "application/json")
 
-        Dim request As New HttpRequestMessage(HttpMethod.Post, OPENAI_API_URL)
+        Dim request As New HttpRequestMessage(HttpMethod.Post, OpenAIApiUrl)
         request.Content = content
         request.Headers.Add("Authorization", "Bearer " & ApiKey)
 
