@@ -114,6 +114,7 @@ namespace CyteBex.Draw
 
                         // Split the segment
                         var splitResult = SplitSegment(remaining, adjustedT);
+                        splitResult.Item1.EndPoint = splitResult.Item2.StartPoint = split.Item1.IntersectionPoint;
                         segmentIntersections.Add(splitResult.Item1);
                         remaining = splitResult.Item2;
                         // Keep the original-segment t of this cut so the next cut can be rescaled

@@ -8,7 +8,7 @@ namespace CyteBex.Draw;
 
 public partial class GraphicsList
 {
-    public partial class OLDMerge
+    public partial class OLDMerge : GraphicsList
     {
         /// <summary>
         /// Union of two outlines. Disjoint outlines are concatenated, and when neither crosses the
@@ -17,10 +17,10 @@ public partial class GraphicsList
         private List<PathCommands> UnionTwoPaths(List<PathCommands> path1, List<PathCommands> path2)
         {
             // Convert path commands to easier-to-work-with bezier segments
-            List<BezierPath> bezierPaths1 = ConvertToBezierPaths(path1);
+            List<BezierPath> bezierPaths1 = base.ConvertToBezierPaths(path1);
             // Both sides are converted before the overlap test, which works on bounding boxes of
             // the converted paths.
-            List<BezierPath> bezierPaths2 = ConvertToBezierPaths(path2);
+            List<BezierPath> bezierPaths2 = base.ConvertToBezierPaths(path2);
 
             // Check if paths overlap at all
             var pathsOverlap = PathsOverlap(bezierPaths1, bezierPaths2);
@@ -91,8 +91,8 @@ public partial class GraphicsList
         private List<PathCommands> SubtractTwoPaths(List<PathCommands> path1, List<PathCommands> path2)
         {
             // Convert path commands to easier-to-work-with bezier segments
-            var bezierPaths1 = ConvertToBezierPaths(path1);
-            var bezierPaths2 = ConvertToBezierPaths(path2);
+            var bezierPaths1 = base.ConvertToBezierPaths(path1);
+            var bezierPaths2 = base.ConvertToBezierPaths(path2);
 
             // Check if paths overlap at all
             var pathsOverlap = PathsOverlap(bezierPaths1, bezierPaths2);
@@ -132,7 +132,7 @@ public partial class GraphicsList
 
             // Split paths at intersection points
             var splitPath1 = SplitPathAtIntersections(bezierPaths1, intersections, true);
-            // Only path1 is classified by MarkPathSegmentsImproved here. The path2 segments are
+            // Both sides are classified by MarkPathSegmentsImproved below. The path2 segments are
             // read through IsInside further down.
             var splitPath2 = SplitPathAtIntersections(bezierPaths2, intersections, false);
 
@@ -140,6 +140,7 @@ public partial class GraphicsList
             // Classify segments of path1 that are NOT inside path2
             // But for path2, we keep parts that ARE inside path1 (we reverse them)
             MarkPathSegmentsImproved(splitPath1, splitPath2, false);
+            MarkPathSegmentsImproved(splitPath2, splitPath1, true);
 
             foreach (var path in splitPath2)
             {
@@ -208,8 +209,8 @@ public partial class GraphicsList
         private List<PathCommands> IntersectTwoPaths(List<PathCommands> path1, List<PathCommands> path2)
         {
             // Convert path commands to easier-to-work-with bezier segments
-            var bezierPaths1 = ConvertToBezierPaths(path1);
-            var bezierPaths2 = ConvertToBezierPaths(path2);
+            var bezierPaths1 = base.ConvertToBezierPaths(path1);
+            var bezierPaths2 = base.ConvertToBezierPaths(path2);
 
             // Check if paths overlap at all
             var pathsOverlap = PathsOverlap(bezierPaths1, bezierPaths2);
@@ -254,15 +255,15 @@ public partial class GraphicsList
 
             // Mark segments as inside only for parts that overlap
             MarkPathSegmentsImproved(splitPath1, splitPath2, true);
-            // Both sides are marked with keep-inside, but only path1's inside pieces are collected
+            // Both sides are marked with keep-inside, and the inside pieces of both are collected
             // below.
             MarkPathSegmentsImproved(splitPath2, splitPath1, true);
 
             // Combine the segments we want to keep
             List<BezierSegment> resultSegments = [];
 
-            // Only path1's pieces are taken, selected by IsInside rather than Keep.
-            foreach (var path in splitPath1)
+            // The pieces of both outlines are taken, selected by IsInside rather than Keep.
+            foreach (var path in splitPath1.Concat(splitPath2))
             {
                 foreach (var segment in path.Segments)
                 {

@@ -616,7 +616,7 @@ namespace CyteBex.Draw
             double t = ((x3 - x1) * (y4 - y3) - (y3 - y1) * (x4 - x3)) / denom;
             // t is the position along a1–a2 and u the position along b1–b2, each from 0 to 1. The
             // tuple is returned as (point, t, u).
-            double u = ((x2 - x1) * (y3 - y1) - (y2 - y1) * (x3 - x1)) / denom;
+            double u = ((x3 - x1) * (y2 - y1) - (y3 - y1) * (x2 - x1)) / denom;
 
             // Verificar si el punto de intersección está dentro de ambos segmentos
             if (t >= 0 && t <= 1 && u >= 0 && u <= 1)
