@@ -97,7 +97,7 @@ Public Class frmMain
             End If
         End If
 
-        AppPath = Path.GetDirectoryName(Application.ExecutablePath) & "\"
+        AppPath = Path.GetDirectoryName(Application.ExecutablePath) & Path.DirectorySeparatorChar
 
         Application.DoEvents()
 
