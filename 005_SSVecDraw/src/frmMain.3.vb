@@ -371,15 +371,15 @@ Partial Public Class frmMain
 
     Private Sub txtGridSize_LostFocus(sender As Object, e As EventArgs) Handles txtGridSize.LostFocus
         If Not IsNumeric(txtGridSize.Text) Then txtGridSize.Text = "10"
-        ' The canvas receives 100 divided by the typed size. For example, 10 gives 10 and 20
-        ' gives 5. Text that is not numeric is first reset to 10.
-        Canvas.GridOptionChanged(menEnableGrid.Checked, 100 / CInt(txtGridSize.Text), 100 / CInt(txtGridSize.Text))
+        ' The canvas receives the typed size in mm, as on load and in menEnableGrid_Click. Text
+        ' that is not numeric is first reset to 10.
+        Canvas.GridOptionChanged(menEnableGrid.Checked, txtGridSize.Text, txtGridSize.Text)
     End Sub
 
     Private Sub txtGridSize_KeyDown(sender As Object, e As KeyEventArgs) Handles txtGridSize.KeyDown
         If e.KeyCode = Keys.Enter Then
             If Not IsNumeric(txtGridSize.Text) Then txtGridSize.Text = "10"
-            Canvas.GridOptionChanged(menEnableGrid.Checked, 100 / CInt(txtGridSize.Text), 100 / CInt(txtGridSize.Text))
+            Canvas.GridOptionChanged(menEnableGrid.Checked, txtGridSize.Text, txtGridSize.Text)
         End If
     End Sub
 

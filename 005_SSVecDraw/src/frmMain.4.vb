@@ -102,6 +102,9 @@ Partial Public Class frmMain
             End If
         End If
 
+        ' The size, and on a move the location, are pixels at the zoom above; the shape keeps mm.
+        SelectedShapeRect.Size = New SizeF(SelectedShapeRect.Width / CurrentZoom, SelectedShapeRect.Height / CurrentZoom)
+        If IsPosition Then SelectedShapeRect.Location = New PointF(SelectedShapeRect.X / CurrentZoom, SelectedShapeRect.Y / CurrentZoom)
         Select Case SelectedShapeType
             Case "Draw.DrawRectangle"
                 CType(SelectedObject, Draw.DrawRectangle).Rect = SelectedShapeRect
@@ -400,11 +403,11 @@ Partial Public Class frmMain
     End Function
 
 
-    Private Sub cmdToBack_Click(sender As Object, e As EventArgs) Handles cmdToBack.Click
+    Private Sub cmdToBack_Click(sender As Object, e As EventArgs) Handles cmdToBack.Click, cmdToBack2.Click
         Canvas.SendShapeToBack()
     End Sub
 
-    Private Sub cmdToFront_Click(sender As Object, e As EventArgs) Handles cmdToFront.Click
+    Private Sub cmdToFront_Click(sender As Object, e As EventArgs) Handles cmdToFront.Click, cmdToFront2.Click
         Canvas.BringShapeToFront()
     End Sub
 
