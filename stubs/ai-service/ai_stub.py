@@ -20,6 +20,7 @@ def describe(model, messages, system, body):
 
 
 class Handler(BaseHTTPRequestHandler):
+    protocol_version = "HTTP/1.1"
     key = ""
 
     def answer(self, status, payload):
