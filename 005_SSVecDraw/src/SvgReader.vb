@@ -22,9 +22,9 @@ Public Class SvgReader
     Private Shared ReadOnly PathPattern As New Regex("[MmLlHhVvCcSsQqTtAaZz]|[-+]?(\d+\.?\d*|\.\d+)([eE][-+]?\d+)?")
 
     ' The outline being read, and the current point, the start of the current figure and the last
-    ' control point (for the smooth curve commands).
+    ' cubic and quadratic control points (for the smooth curve commands S and T).
     Private _cmds As List(Of PathCommands)
-    Private _cur, _start, _ctrl As PointF
+    Private _cur, _start, _ctrl, _qctrl As PointF
 
     Public Sub New(ByVal path As String)
         ' The DOCTYPE that tracers write names an outside DTD: it is skipped, never fetched.
@@ -288,7 +288,6 @@ Public Class SvgReader
                     CurveTo(New PointF(_cur.X + 2 / 3 * (q.X - _cur.X), _cur.Y + 2 / 3 * (q.Y - _cur.Y)),
                             New PointF(p.X + 2 / 3 * (q.X - p.X), p.Y + 2 / 3 * (q.Y - p.Y)), p)
                     _qctrl = q
-                    Continue While
                 Case "A"c
                     Dim rx As Single = num(), ry As Single = num(), angle As Single = num()
                     Dim large As Boolean = num() <> 0, sweep As Boolean = num() <> 0
@@ -299,10 +298,9 @@ Public Class SvgReader
                 Case Else
                     Exit While
             End Select
-            _qctrl = _cur
+            ' A smooth curve mirrors the last control point only after a curve of its own kind.
+            If "QT".IndexOf(Char.ToUpper(cmd)) < 0 Then _qctrl = _cur
+            If "CS".IndexOf(Char.ToUpper(cmd)) < 0 Then _ctrl = _cur
         End While
     End Sub
-
-    ' The last quadratic control point (for T).
-    Private _qctrl As PointF
 End Class
