@@ -420,7 +420,7 @@ namespace CyteBex.Draw
 
                 // Calculate intersection
                 double ua = ((x3 - x1) * (y4 - y3) - (y3 - y1) * (x4 - x3)) / denominator;
-                double ub = ((x2 - x1) * (y3 - y1) - (y2 - y1) * (x3 - x1)) / denominator;
+                double ub = ((x3 - x1) * (y2 - y1) - (y3 - y1) * (x2 - x1)) / denominator;
 
                 // Check if intersection is within both segments
                 if (ua >= 0 && ua <= 1 && ub >= 0 && ub <= 1)

@@ -93,6 +93,7 @@ namespace CyteBex.Draw
             BezierPath currentPath = new BezierPath();
             PointF currentPoint = PointF.Empty;
             PointF pathStartPoint = PointF.Empty;
+            bool hasCurrentPoint = false;
             int pathIndex = 0;
 
             for (int i = 0; i < pathCommands.Count; i++)
@@ -113,14 +114,14 @@ namespace CyteBex.Draw
 
                         currentPoint = cmd.P;
                         pathStartPoint = currentPoint;
+                        hasCurrentPoint = true;
                         currentPath.PathIndex = pathIndex;
                         break;
 
                     case 'L': // LineTo
-                        // PointF.Empty doubles as "no current point", so a line or curve before
-                        // any 'M', or right after 'Z', is dropped. A real point at (0,0) also
-                        // counts as no point and its segments are dropped.
-                        if (currentPoint != PointF.Empty)
+                        // A line or curve before any 'M', or right after 'Z', has no current point
+                        // and is dropped. A point at (0,0) is a real point.
+                        if (hasCurrentPoint)
                         {
                             BezierSegment lineSegment = new BezierSegment(
                                 currentPoint, cmd.P, PointF.Empty, PointF.Empty, 'L');
@@ -134,7 +135,7 @@ namespace CyteBex.Draw
                         break;
 
                     case 'C': // Curve
-                        if (currentPoint != PointF.Empty)
+                        if (hasCurrentPoint)
                         {
                             BezierSegment curveSegment = new BezierSegment(
                                 currentPoint, cmd.P, cmd.b1, cmd.b2, 'C');
@@ -147,7 +148,7 @@ namespace CyteBex.Draw
 
                     case 'Z': // ClosePath
                               // Si el punto actual no es el punto inicial, agregar línea para cerrar
-                        if (currentPoint != PointF.Empty && pathStartPoint != PointF.Empty &&
+                        if (hasCurrentPoint &&
                             !(Math.Abs(currentPoint.X - pathStartPoint.X) < 0.001 && Math.Abs(currentPoint.Y - pathStartPoint.Y) < 0.001))
                         {
                             BezierSegment closingSegment = new BezierSegment(
@@ -163,6 +164,7 @@ namespace CyteBex.Draw
                         pathIndex++;
                         currentPoint = PointF.Empty;
                         pathStartPoint = PointF.Empty;
+                        hasCurrentPoint = false;
                         break;
                 }
             }

@@ -131,16 +131,10 @@ Public Class frmMain
         Catch
         End Try
 
-        ' 2. Fallback: a process that still has no main window after a grace
-        '    period is treated as a bridge.
-        Try
-            If p.MainWindowHandle <> IntPtr.Zero Then Return False
-            Thread.Sleep(1500)
-            p.Refresh()
-            Return p.MainWindowHandle = IntPtr.Zero
-        Catch
-            Return False
-        End Try
+        ' 2. Fallback: without the command line a missing main window proves
+        '    nothing (the user's app minimized to the tray has none either), so
+        '    the process is not treated as a bridge and the user is asked first.
+        Return False
     End Function
 
     'Read the settings from local flat DB

@@ -210,13 +210,14 @@ Public Class LauncherTests
         End Using
     End Sub
 
-    ' An SC process with no window is a background bridge: it is ended without asking.
+    ' An SC process with no window but no bridge's command line may be the user's own, minimized
+    ' to the tray: the user is asked before it is ended.
     <Fact>
-    Public Sub WindowlessCommander_EndedWithoutAsking()
+    Public Sub WindowlessCommander_AskedBeforeItIsEnded()
         Serve("1.1")
-        Using bridge = StartNamed("SC")
-            Assert.Empty(Launch("1.1"))
-            Assert.True(bridge.WaitForExit(5000))
+        Using old = StartNamed("SC")
+            Assert.Equal({"DIALOG Already running | Yes"}, Launch("1.1", "Yes"))
+            Assert.True(old.WaitForExit(5000))
         End Using
         Assert.Equal({""}, ScStarts(1))
     End Sub

@@ -15,8 +15,8 @@ Public Class SVGTrace
             End If
             args &= " -corner-t " & ct.ToString()
             args &= " -filter-iterations " & FilterIterations
-            args &= " -line-reversion " & LineReversion.ToString
-            args &= " -line-threshold " & LineThreshold.ToString
+            args &= " -line-reversion " & LineReversion.ToString(Globalization.CultureInfo.InvariantCulture)
+            args &= " -line-threshold " & LineThreshold.ToString(Globalization.CultureInfo.InvariantCulture)
             args &= " -corner-surround " & CornerSurround.ToString
             ' The image path goes last and in quotes, so a startup folder with spaces stays one
             ' argument.

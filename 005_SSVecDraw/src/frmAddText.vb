@@ -40,20 +40,27 @@ Public Class frmAddText
         path.AddString(RTB.Text, RTB.Font.FontFamily, RTB.Font.Style, RTB.Font.Size, New Point(0, 0), StringFormat.GenericTypographic)
 
         'Fill the path of the string
-        g.FillPath(New SolidBrush(Color.White), path)
+        g.FillPath(Brushes.White, path)
         'draw the Edge of the string In black
         Dim Pen As New Pen(Color.Black, 1.0F)
         ' Filling white on white leaves only this black edge, so the tracer gets letter outlines
         ' rather than solid shapes.
         g.DrawPath(Pen, path)
         path.Dispose()
+        Pen.Dispose()
+        MyFont.Dispose()
+        g.Dispose()
 
         'Convert the bitmap to a B&W bitmap 
         Dim BWBMP As New Bitmap(bmp, New Size(bmp.Width, bmp.Height))
+        BWBMP.Dispose()
         ' Format1bppIndexed holds one bit per pixel, so the anti-aliased grey edges end up pure
         ' black or white.
         BWBMP = (bmp.Clone(New Rectangle(0, 0, bmp.Width, bmp.Height), PixelFormat.Format1bppIndexed))
+        bmp.Dispose()
 
+        ' The preview it replaces is released.
+        If pbDisplay.Image IsNot Nothing Then pbDisplay.Image.Dispose()
         pbDisplay.Image = BWBMP
 
         'Trace bitmap and convert to SVG

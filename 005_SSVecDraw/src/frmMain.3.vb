@@ -33,7 +33,7 @@ Partial Public Class frmMain
         If nFont.ShowDialog() <> DialogResult.Cancel Then
             lblTextFont.Text = nFont.Font.Name.ToString & ControlChars.NewLine & nFont.Font.Size.ToString & "pt" & ControlChars.NewLine & nFont.Font.Style.ToString
             ' Retrieve the selected Font.
-            Dim SelectedFont As Font = nFont.Font
+            SelectedTextFont = nFont.Font
         End If
     End Sub
 
@@ -91,6 +91,8 @@ Partial Public Class frmMain
             ' This is reached only after the file has been written without an exception.
             RaiseEvent JobExported(SaveLocation)
             MsgBox("Your G-code file has been saved successfully!", MsgBoxStyle.Information, "Gcode generated")
+        Else
+            Dlg.Dispose()
         End If
 
     End Sub
@@ -205,9 +207,9 @@ Partial Public Class frmMain
     End Function
 
     ''' <summary>
-    ''' A spindle-on line gets Z0 before it and a pierce dwell after it. A spindle-off line gets
-    ''' the optional before-arc dwell, the line itself, the optional after-arc dwell, then a
-    ''' move to the plasma safe Z, in that order.
+    ''' A spindle-on line gets Z0 before it and the optional pierce dwell after it. A spindle-off
+    ''' line gets the optional before-arc dwell, the line itself, the optional after-arc dwell,
+    ''' then a move to the plasma safe Z, in that order.
     ''' </summary>
     Public Function PlasmaConvert(Gcode As String) As String
         Dim DwellGcode As String = ""
@@ -229,8 +231,10 @@ Partial Public Class frmMain
                 ' Despite its name, this is written before the spindle-on line and lowers to
                 ' Z0.
                 AfterArcSafeHeight = "Z" & "0" & ControlChars.Lf
-                ' This dwell is added on every spindle-on line.
-                DwellGcode = "G4 P" & txtPierceTime.Text
+                ' The pierce dwell is added when Pierce Time is ticked, as the arc delays are.
+                If menPierceTime.Checked = True Then
+                    DwellGcode = "G4 P" & txtPierceTime.Text
+                End If
             End If
             If gcp(i).ToUpper.StartsWith("M05") Or gcp(i).ToUpper.StartsWith("M5") Then
                 AfterArcRising = "Z" & txtSafeZPlasma.Text & ControlChars.Lf
@@ -721,7 +725,7 @@ Partial Public Class frmMain
             ' DisplayLocation must keep the "Draw." prefix.
             SelectedShapeType = _SelectedObjects(0).GetType().ToString()
             Select Case SelectedShapeType
-                Case "Draw.DrawRectangle"
+                Case "Draw.DrawRectangle", "Draw.DrawText"
                     SelectedShapeRect = CType(_SelectedObjects(0), Draw.DrawRectangle).Rect
                     OriginalShapeRect = New RectangleF(SelectedShapeRect.Location, SelectedShapeRect.Size)
 

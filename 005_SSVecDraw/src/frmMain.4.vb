@@ -62,14 +62,15 @@ Partial Public Class frmMain
             Dim NRectY As Integer = SelectedShapeRect.Y * CurrentZoom
             Dim oRectW As Integer = OriginalShapeRect.Width * CurrentZoom
             Dim oRectH As Integer = OriginalShapeRect.Height * CurrentZoom
-            Dim nRectW As Integer = SelectedShapeRect.Width * CurrentZoom
-            Dim nRectH As Integer = SelectedShapeRect.Height * CurrentZoom
+            Dim nRectW As Integer = SelectedShapeRect.Width
+            Dim nRectH As Integer = SelectedShapeRect.Height
 
 
             ' The resize is sent only when the size really changed, so a Lost Focus with no edit
             ' adds nothing.
             If OriginalShapeRect.Size <> SelectedShapeRect.Size Then
-                ' Passes the old and new bottom-right corners, both scaled by the zoom.
+                ' Passes the old and new bottom-right corners, both in pixels at the zoom (the new
+                ' size above is already scaled).
                 Canvas.ShapeRectResized(SelectedObject, New Point(oRectW + oRectX, oRectH + oRectY), New Point(nRectW + NRectX, nRectH + NRectY), 5I)
             End If
         Else
@@ -463,17 +464,17 @@ Partial Public Class frmMain
 
         Select Case SelectedShapeType
             Case "Draw.DrawRectangle"
-                CType(SelectedObject, Draw.DrawRectangle).Name = txtTextFont.Text
+                CType(SelectedObject, Draw.DrawRectangle).Name = NewName
             Case "Draw.DrawEllipse"
-                CType(SelectedObject, Draw.DrawEllipse).Name = txtTextFont.Text
+                CType(SelectedObject, Draw.DrawEllipse).Name = NewName
             Case "Draw.DrawLine"
-                CType(SelectedObject, Draw.DrawLine).Name = txtTextFont.Text
+                CType(SelectedObject, Draw.DrawLine).Name = NewName
             Case "Draw.DrawPolygon"
-                CType(SelectedObject, Draw.DrawPolygon).Name = txtTextFont.Text
+                CType(SelectedObject, Draw.DrawPolygon).Name = NewName
             Case "Draw.DrawPath"
-                CType(SelectedObject, Draw.DrawPath).Name = txtTextFont.Text
+                CType(SelectedObject, Draw.DrawPath).Name = NewName
             Case "Draw.DrawText"
-                CType(SelectedObject, Draw.DrawText).Name = txtTextFont.Text
+                CType(SelectedObject, Draw.DrawText).Name = NewName
         End Select
     End Sub
 

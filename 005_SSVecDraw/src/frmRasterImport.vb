@@ -18,18 +18,23 @@ Public Class frmRasterImport
         lblStatus.Text = "Vectorizing your image, please wait..."
         ' Repaints the status text before the trace, which blocks the UI thread until it finishes.
         Me.Refresh()
-        Dim bmOrig As Bitmap
-        bmOrig = New Bitmap(Filename)
-        Dim bmTmp As Bitmap
-        bmTmp = New Bitmap(bmOrig, New Size(bmOrig.Width, bmOrig.Height))
-        bmTmp = bmOrig.Clone(New Rectangle(0, 0, bmOrig.Width, bmOrig.Height), Imaging.PixelFormat.Format1bppIndexed)
-        Dim Tracer As New SVGTrace()
-        SVGStr = Tracer.BitmapToSvgString(bmTmp, polygon, CInt(numCornerthreshold.Value), CInt(numLineThreshold.Value), CInt(numSmoothing.Value), CDbl(numLineReversion.Value), CDbl(numLineThreshold.Value), CInt(numCornerSurround.Value))
-        lblStatus.Text = "Showing preview..."
-        Me.Refresh()
-        WB.DocumentText = MakeHTMLString(SVGStr)
-        lblStatus.Text = "Done!"
+        ' An image that cannot be read or converted is reported below as well.
         Try
+            Dim bmOrig As Bitmap
+            bmOrig = New Bitmap(Filename)
+            Dim bmTmp As Bitmap
+            bmTmp = New Bitmap(bmOrig, New Size(bmOrig.Width, bmOrig.Height))
+            bmTmp.Dispose()
+            bmTmp = bmOrig.Clone(New Rectangle(0, 0, bmOrig.Width, bmOrig.Height), Imaging.PixelFormat.Format1bppIndexed)
+            ' Releases the file, which the bitmap read from it holds open.
+            bmOrig.Dispose()
+            Dim Tracer As New SVGTrace()
+            SVGStr = Tracer.BitmapToSvgString(bmTmp, polygon, CInt(numCornerthreshold.Value), CInt(numLineThreshold.Value), CInt(numSmoothing.Value), CDbl(numLineReversion.Value), CDbl(numLineThreshold.Value), CInt(numCornerSurround.Value))
+            bmTmp.Dispose()
+            lblStatus.Text = "Showing preview..."
+            Me.Refresh()
+            WB.DocumentText = MakeHTMLString(SVGStr)
+            lblStatus.Text = "Done!"
             System.IO.File.WriteAllText(Application.StartupPath & "\tmpsvg.dat", SVGStr)
             Application.DoEvents()
         Catch ex As Exception
@@ -92,7 +97,8 @@ Public Class frmRasterImport
     End Sub
 
     Private Sub cmdZoomOut_Click(sender As Object, e As EventArgs) Handles cmdZoomOut.Click
-        InitialZoom -= 20
+        ' 20% is the smallest step.
+        If InitialZoom > 20 Then InitialZoom -= 20
         PerformZoom(InitialZoom)
     End Sub
 End Class

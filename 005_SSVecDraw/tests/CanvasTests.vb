@@ -193,6 +193,14 @@ Public Class CanvasTests
         Handler("txtShapeName_KeyDown", frm.txtShapeName, New KeyEventArgs(Keys.Enter))
         Assert.Equal("Plate", r.Name)
         Assert.Equal("Plate", ListNames()(1))
+        frm.UpDateShapeName("Base")
+        Assert.Equal("Base", r.Name)
+
+        ' A text block shows its own place and size, not those of the shape selected before it.
+        Shapes.Add(New DrawText With {.Rect = New RectangleF(5, 10, 30, 20)})
+        frm.Canvas.SelectShape(0)
+        Assert.Equal(30D, frm.numWidth.Value)
+        Assert.Equal(5D, frm.numX.Value)
 
         ' The list shows the oldest first; picking it selects that shape on the canvas.
         frm.TCMain.SelectedTab = frm.TabPage2
@@ -265,6 +273,18 @@ Public Class CanvasTests
         frm.txtSafeZ.Text = "x"
         Handler("txtSafeZ_LostFocus", frm.txtSafeZ, EventArgs.Empty)
         Assert.Equal("1", frm.txtSafeZ.Text)
+    End Sub
+
+    <Fact>
+    Public Sub ChooseFont_KeepsTheFontChosen()
+        Run(Sub() Handler("cmdChooseFont_Click", frm.cmdChooseFont, EventArgs.Empty),
+            Function(d)
+                Dim ok = d.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = "OK")
+                If ok IsNot Nothing Then ok.PerformClick()
+                Return ok IsNot Nothing
+            End Function)
+        Assert.NotNull(frm.SelectedTextFont)
+        Assert.StartsWith(frm.SelectedTextFont.Name, frm.lblTextFont.Text)
     End Sub
 
     <Fact>

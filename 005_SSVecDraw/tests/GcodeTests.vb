@@ -48,6 +48,7 @@ Public Class GcodeTests
     Public Sub Export_Plasma_PierceDwellArcDelayAndSafeZ()
         Dim titles As List(Of String) = Nothing
         Dim lines = Export(Function(f) f.menPlasma, Sub(f)
+                                            f.menPierceTime.Checked = True
                                             f.txtPierceTime.Text = "2"
                                             f.menBeforeArcDelay.Checked = True
                                             f.txtBeforeArcDelay.Text = "3"
@@ -56,6 +57,10 @@ Public Class GcodeTests
         Assert.Equal({"Gcode generated"}, titles)
         AssertInOrder(lines, "G0X300Y200", "Z0", "M3S90000", "G4 P2", "G1X400Y200F800")
         AssertInOrder(lines, "G1X300Y200", "G4 P3", "M5", "Z4")
+
+        ' Unticked, the pierce time adds no dwell.
+        lines = Export(Function(f) f.menPlasma, Sub(f) f.txtPierceTime.Text = "2", titles)
+        AssertInOrder(lines, "G0X300Y200", "Z0", "M3S90000", "G1X400Y200F800")
     End Sub
 
     <Fact>

@@ -43,8 +43,8 @@ Friend Module FormDriver
     End Function
 
     ''' <summary>
-    ''' Runs the action with a timer answering each dialog that opens, in turn; a message box is
-    ''' closed and its title noted. Returns those titles.
+    ''' Runs the action with a timer answering each dialog that opens, in turn, once no message box
+    ''' covers it; a message box is closed and its title noted. Returns those titles.
     ''' </summary>
     Function Run(action As Action, ParamArray answers() As Func(Of Form, Boolean)) As List(Of String)
         Dim titles As New List(Of String)
@@ -52,7 +52,7 @@ Friend Module FormDriver
         Using t As New Timer With {.Interval = 200}
             AddHandler t.Tick, Sub()
                                    For Each d As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                       If Not d.Visible OrElse Not d.Modal Then Continue For
+                                       If Not d.Visible OrElse Not d.Modal OrElse Not d.Enabled Then Continue For
                                        If d.GetType().Name = "MessageBoxForm" Then
                                            titles.Add(d.Text)
                                            d.Close()
@@ -229,6 +229,23 @@ Public Class SvgTests
     End Sub
 
     <Fact>
+    Public Sub Trace_FractionsTakeADot_InAnyCulture()
+        WithTracer(Sub()
+                       ' A tracer that writes back the options it is given
+                       IO.File.WriteAllText(Path.Combine(Application.StartupPath, "tracer.exe"), "#!/bin/sh" & vbLf & "echo ""$@""" & vbLf)
+                       Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+                       Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+                       Try
+                           Using bmp As New Bitmap(10, 10)
+                               Assert.Contains("-line-reversion 0.5 -line-threshold 2.5 ", New SVGTrace().BitmapToSvgString(bmp, False, 100, 2, 2, 0.5, 2.5, 3))
+                           End Using
+                       Finally
+                           Threading.Thread.CurrentThread.CurrentCulture = culture
+                       End Try
+                   End Sub)
+    End Sub
+
+    <Fact>
     Public Sub AddText_TracesTheTypedText_CancelAddsNothing()
         WithTracer(AddressOf AddText)
     End Sub
@@ -251,6 +268,13 @@ Public Class SvgTests
         IO.File.WriteAllText(bad, "this is not a drawing")
         Dim titles = Run(Sub() f.menLoad.PerformClick(), FileName(bad))
         Assert.Equal({"Import failed"}, titles)
+        Assert.Equal(0, Shapes(f).Count)
+
+        ' An image that cannot be read is reported by the trace dialog, which then adds nothing.
+        Dim badImage As String = TempFile(".png")
+        IO.File.WriteAllText(badImage, "this is not an image")
+        titles = Run(Sub() f.menLoad.PerformClick(), FileName(badImage), Click("cmdCancel"))
+        Assert.Equal({"Cannot Vectorize"}, titles)
         Assert.Equal(0, Shapes(f).Count)
     End Sub
 End Class
