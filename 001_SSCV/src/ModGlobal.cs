@@ -1,6 +1,5 @@
 using System;
 using Microsoft.VisualBasic;
-using Microsoft.VisualBasic.CompilerServices;
 using SSCV.My;
 using System.IO;
 using System.Windows.Forms;
@@ -44,10 +43,7 @@ namespace SSCV
             catch (Exception ex)
             {
                 // Any startup error ends Main after its message box.
-                ProjectData.SetProjectError(ex);
-                Exception ex2 = ex;
-                Interaction.MsgBox(ex2.Message, MsgBoxStyle.Exclamation, null);
-                ProjectData.ClearProjectError();
+                Interaction.MsgBox(ex.Message, MsgBoxStyle.Exclamation, null);
             }
         }
     }
