@@ -24,13 +24,12 @@ Public Class frmMain
 
     Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Allow TLS 1.0 through TLS 1.3 for the update server.
-        ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls Or SecurityProtocolType.Tls11 Or SecurityProtocolType.Tls12 Or CType(12288, SecurityProtocolType)
+        ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls Or SecurityProtocolType.Tls11 Or SecurityProtocolType.Tls12 Or SecurityProtocolType.Tls13
 
         ' Pick launch target based on the passed /app= flag. Defaults to
         ' Commander SC.exe.
         Try
-            Dim ga = Environment.GetCommandLineArgs()
-            For Each arg In ga
+            For Each arg In Environment.GetCommandLineArgs()
                 If String.Equals(arg, "/app=suite", StringComparison.OrdinalIgnoreCase) Then
                     LaunchExe = "SSVecDraw.exe"
                     LaunchProcName = "SSVecDraw"
@@ -188,8 +187,7 @@ Public Class frmMain
             For n As Integer = 1 To cvLines.Length - 1
                 Dim cmd = cvLines(n).Trim()
                 If cmd.Length > 0 AndAlso Not cmd.StartsWith("#") Then
-                    Dim parts = cmd.Split("|"c)
-                    ExtendedCommands.Add(parts)
+                    ExtendedCommands.Add(cmd.Split("|"c))
                 End If
             Next
         Catch ex As Exception
