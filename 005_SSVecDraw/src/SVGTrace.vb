@@ -3,7 +3,7 @@ Public Class SVGTrace
     ''' Builds the tracer command line from these options and returns the SVG the tracer writes to
     ''' standard output.
     ''' </summary>
-    Public Function BitmapToSvgString(bmp As Bitmap, Centerline As Boolean, ct As Integer, lt As Integer,
+    Public Function BitmapToSvgString(bmp As Bitmap, Centerline As Boolean, CornerThreshold As Integer, lt As Integer,
                                       FilterIterations As Integer, LineReversion As Double, LineThreshold As Double,
                                       CornerSurround As Integer) As String
         ' Any failure while saving or tracing shows its message and gives an empty string.
@@ -13,7 +13,7 @@ Public Class SVGTrace
             If Centerline Then
                 args &= " -centerline"
             End If
-            args &= " -corner-t " & ct.ToString()
+            args &= " -corner-t " & CornerThreshold.ToString()
             args &= " -filter-iterations " & FilterIterations
             args &= " -line-reversion " & LineReversion.ToString(Globalization.CultureInfo.InvariantCulture)
             args &= " -line-threshold " & LineThreshold.ToString(Globalization.CultureInfo.InvariantCulture)

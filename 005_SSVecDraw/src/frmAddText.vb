@@ -10,7 +10,7 @@ Public Class frmAddText
     Private Sub frmAddText_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         CurrFont = Panel2.Font
         With CurrFont
-            lblCurrentFont.Text = .Name.ToString & ", " & .Size.ToString & ", " & .Style.ToString
+            lblCurrentFont.Text = .Name & ", " & .Size.ToString & ", " & .Style.ToString
         End With
         ' Setting the index raises SelectedIndexChanged, which draws the first preview.
         cmBTraceType.SelectedIndex = 0   'Set center line
@@ -29,7 +29,6 @@ Public Class frmAddText
         Dim g As Graphics = Graphics.FromImage(bmp)
         g.Clear(Color.White)
         Dim path As New GraphicsPath()
-        Dim MyFont As New Font("Impact", 60, FontStyle.Regular)
 
         g.TextRenderingHint = System.Drawing.Text.TextRenderingHint.AntiAlias
         g.SmoothingMode = SmoothingMode.AntiAlias
@@ -48,15 +47,12 @@ Public Class frmAddText
         g.DrawPath(Pen, path)
         path.Dispose()
         Pen.Dispose()
-        MyFont.Dispose()
         g.Dispose()
 
         'Convert the bitmap to a B&W bitmap 
-        Dim BWBMP As New Bitmap(bmp, New Size(bmp.Width, bmp.Height))
-        BWBMP.Dispose()
         ' Format1bppIndexed holds one bit per pixel, so the anti-aliased grey edges end up pure
         ' black or white.
-        BWBMP = (bmp.Clone(New Rectangle(0, 0, bmp.Width, bmp.Height), PixelFormat.Format1bppIndexed))
+        Dim BWBMP As Bitmap = bmp.Clone(New Rectangle(0, 0, bmp.Width, bmp.Height), PixelFormat.Format1bppIndexed)
         bmp.Dispose()
 
         ' The preview it replaces is released.
@@ -94,8 +90,7 @@ Public Class frmAddText
     Private Function MakeHTMLString(SVGData As String) As String
         ' IE=9 takes the WebBrowser control out of its older default mode so the inline SVG is
         ' rendered.
-        Dim STR As String = "<!DOCTYPE html><html><head><meta http-equiv=""X-UA-Compatible"" content=""IE=9""/></head><body>" & "<div Class=""container"" style=""width:100%; height: 100%;"">" & SVGData & "</div></body></html>"
-        Return STR
+        Return "<!DOCTYPE html><html><head><meta http-equiv=""X-UA-Compatible"" content=""IE=9""/></head><body>" & "<div Class=""container"" style=""width:100%; height: 100%;"">" & SVGData & "</div></body></html>"
     End Function
     'Allow the user to set the current font
     Private Sub cmdChooseFont_Click(sender As Object, e As EventArgs) Handles cmdChooseFont.Click
@@ -104,7 +99,7 @@ Public Class frmAddText
         If dlg.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             CurrFont = dlg.Font
             With CurrFont
-                lblCurrentFont.Text = .Name.ToString & ", " & .Size.ToString & ", " & .Style.ToString
+                lblCurrentFont.Text = .Name & ", " & .Size.ToString & ", " & .Style.ToString
             End With
             RTB.Font = dlg.Font
         End If

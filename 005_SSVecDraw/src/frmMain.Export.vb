@@ -31,7 +31,7 @@ Partial Public Class frmMain
         nFont.Font = SelectedTextFont
         ' See if the user clicked OK.
         If nFont.ShowDialog() <> DialogResult.Cancel Then
-            lblTextFont.Text = nFont.Font.Name.ToString & ControlChars.NewLine & nFont.Font.Size.ToString & "pt" & ControlChars.NewLine & nFont.Font.Style.ToString
+            lblTextFont.Text = nFont.Font.Name & ControlChars.NewLine & nFont.Font.Size.ToString & "pt" & ControlChars.NewLine & nFont.Font.Style.ToString
             ' Retrieve the selected Font.
             SelectedTextFont = nFont.Font
         End If
@@ -709,11 +709,9 @@ Partial Public Class frmMain
         Dim SelectedShapesArray(_SelectedObjects.Count - 1)
         For Each obj In _SelectedObjects
 
-            ' Interlocked.Increment returns the new count and the subtraction reads the
-            ' already-raised dCount, so Min always picks the count before the increment. For
-            ' example, with dCount at 0 the call gives Min(1, 0) = 0, so the objects fill
-            ' slots 0, 1, 2 in list order.
-            SelectedShapesArray(Math.Min(System.Threading.Interlocked.Increment(dCount), dCount - 1)) = obj
+            ' The objects fill slots 0, 1, 2 in list order.
+            SelectedShapesArray(dCount) = obj
+            dCount += 1
 
         Next
         If _SelectedObjects.Count > 0 Then

@@ -464,17 +464,17 @@ Partial Public Class frmMain
 
         Select Case SelectedShapeType
             Case "Draw.DrawRectangle"
-                CType(SelectedObject, Draw.DrawRectangle).Name = NewName
+                SelectedObject.Name = NewName
             Case "Draw.DrawEllipse"
-                CType(SelectedObject, Draw.DrawEllipse).Name = NewName
+                SelectedObject.Name = NewName
             Case "Draw.DrawLine"
-                CType(SelectedObject, Draw.DrawLine).Name = NewName
+                SelectedObject.Name = NewName
             Case "Draw.DrawPolygon"
-                CType(SelectedObject, Draw.DrawPolygon).Name = NewName
+                SelectedObject.Name = NewName
             Case "Draw.DrawPath"
-                CType(SelectedObject, Draw.DrawPath).Name = NewName
+                SelectedObject.Name = NewName
             Case "Draw.DrawText"
-                CType(SelectedObject, Draw.DrawText).Name = NewName
+                SelectedObject.Name = NewName
         End Select
     End Sub
 

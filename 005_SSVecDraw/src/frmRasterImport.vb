@@ -10,10 +10,10 @@ Public Class frmRasterImport
     ''' </summary>
     Public Cancel As Boolean = True
     Private Sub cmdUpdate_Click(sender As Object, e As EventArgs) Handles cmdUpdate.Click
-        Dim polygon As Boolean = True
-        ' Only index 1 (Outline) turns polygon off; index 0 (Center line) keeps it on.
+        Dim centerLine As Boolean = True
+        ' Only index 1 (Outline) turns centerLine off; index 0 (Center line) keeps it on.
         If cmBTraceType.SelectedIndex = 1 Then
-            polygon = False
+            centerLine = False
         End If
         lblStatus.Text = "Vectorizing your image, please wait..."
         ' Repaints the status text before the trace, which blocks the UI thread until it finishes.
@@ -22,14 +22,11 @@ Public Class frmRasterImport
         Try
             Dim bmOrig As Bitmap
             bmOrig = New Bitmap(Filename)
-            Dim bmTmp As Bitmap
-            bmTmp = New Bitmap(bmOrig, New Size(bmOrig.Width, bmOrig.Height))
-            bmTmp.Dispose()
-            bmTmp = bmOrig.Clone(New Rectangle(0, 0, bmOrig.Width, bmOrig.Height), Imaging.PixelFormat.Format1bppIndexed)
+            Dim bmTmp As Bitmap = bmOrig.Clone(New Rectangle(0, 0, bmOrig.Width, bmOrig.Height), Imaging.PixelFormat.Format1bppIndexed)
             ' Releases the file, which the bitmap read from it holds open.
             bmOrig.Dispose()
             Dim Tracer As New SVGTrace()
-            SVGStr = Tracer.BitmapToSvgString(bmTmp, polygon, CInt(numCornerthreshold.Value), CInt(numLineThreshold.Value), CInt(numSmoothing.Value), CDbl(numLineReversion.Value), CDbl(numLineThreshold.Value), CInt(numCornerSurround.Value))
+            SVGStr = Tracer.BitmapToSvgString(bmTmp, centerLine, CInt(numCornerthreshold.Value), CInt(numLineThreshold.Value), CInt(numSmoothing.Value), CDbl(numLineReversion.Value), CDbl(numLineThreshold.Value), CInt(numCornerSurround.Value))
             bmTmp.Dispose()
             lblStatus.Text = "Showing preview..."
             Me.Refresh()
