@@ -58,7 +58,7 @@ namespace CyteBex.Draw
                     (isFirstPath ? a.T1 : a.T2).CompareTo(isFirstPath ? b.T1 : b.T2));
 
                 // Group intersections by segment
-                var segmentIntersections = new List<BezierSegment>();
+                var splitSegments = new List<BezierSegment>();
                 var splitMap = new Dictionary<int, List<Tuple<PathIntersection, double>>>();
 
                 foreach (var intersection in pathIntersections)
@@ -92,7 +92,7 @@ namespace CyteBex.Draw
                     // If this segment doesn't need splitting, add it directly
                     if (!splitMap.ContainsKey(j))
                     {
-                        segmentIntersections.Add(segment.Clone());
+                        splitSegments.Add(segment.Clone());
                         continue;
                     }
 
@@ -115,7 +115,7 @@ namespace CyteBex.Draw
                         // Split the segment
                         var splitResult = SplitSegment(remaining, adjustedT);
                         splitResult.Item1.EndPoint = splitResult.Item2.StartPoint = split.Item1.IntersectionPoint;
-                        segmentIntersections.Add(splitResult.Item1);
+                        splitSegments.Add(splitResult.Item1);
                         remaining = splitResult.Item2;
                         // Keep the original-segment t of this cut so the next cut can be rescaled
                         // against the shorter leftover piece.
@@ -123,11 +123,11 @@ namespace CyteBex.Draw
                     }
 
                     // Add the remaining part
-                    segmentIntersections.Add(remaining);
+                    splitSegments.Add(remaining);
                 }
 
                 // Update the path with the split segments
-                path.Segments = segmentIntersections;
+                path.Segments = splitSegments;
             }
 
             return splitPaths;

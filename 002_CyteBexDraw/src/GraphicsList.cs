@@ -73,8 +73,6 @@ namespace CyteBex.Draw
             return bestSegment;
         }
 
-        // ADD CONNECTED FIGURES IMPLEMENTATION
-
         private string PointToKey(PointF point)
         {
             // Redondear al entero más cercano para buscar conexiones
