@@ -6,8 +6,6 @@ namespace CyteBex.Draw
 {
     public partial class GraphicsList
     {
-        #region ADD FIGURES CONNECTED  METHODOS
-
         private OrientedSegment FindBestConnectedSegment(PointF point, Dictionary<string, List<OrientedSegment>> connectionMap, HashSet<OrientedSegment> usedSegments, double tolerance)
         {
             OrientedSegment bestSegment = null;
@@ -866,7 +864,5 @@ namespace CyteBex.Draw
                 }
             }
         }
-
-        #endregion
     }
 }
